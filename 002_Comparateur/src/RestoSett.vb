@@ -1,0 +1,94 @@
+Option Compare Text
+Imports System.Configuration
+Imports System.Xml
+Module RestoSett
+   Public Sub restore_settings()
+
+
+        Dim Message As String
+        Dim file As String
+        Dim nur As String
+        Dim Names() As String
+        Dim separationDate As DateTime
+        Dim lastpsd As DateTime
+        Dim version As String
+        Dim bool As Boolean
+
+
+        version = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor
+        ' Version is Major.Minor only, so builds that differ in build or revision number do not
+        ' restore again.
+        bool = My.Settings.settingsrestored = version
+        If bool = False Then
+            Message = Environment.GetEnvironmentVariable("UserProfile") & "\AppData\Local\Solvilix"
+            file = Dir(Message, vbDirectory)
+            nur = ""
+
+
+
+            Try
+
+                Names = IO.Directory.GetFiles(Message, "*.*", System.IO.SearchOption.AllDirectories)
+                If Names.Length = 0 Then
+                Else
+                    separationDate = New DateTime(2000, 1, 1)
+
+
+                    For Each Name As String In Names
+                        ' Option Compare Text makes both name checks case-insensitive.
+                        If InStr(Name, "Comparateur.exe") <> 0 Then
+
+                            If Right(Name, 11) = "user.config" Then
+                                lastpsd = System.IO.File.GetLastWriteTime(Name)
+
+                                ' Keeps the newest user.config; files last written before 2000 are
+                                ' ignored.
+                                If lastpsd > separationDate Then
+                                    separationDate = lastpsd
+                                    nur = Name
+                                End If
+
+                            End If
+
+                        End If
+
+                    Next
+
+                    load_parameters()
+                    Dim monDocument As XmlDocument
+                    Dim leNode As XmlNode
+                    monDocument = New XmlDocument()
+                    ' With no match, nur is still empty, so Load throws and the outer Catch runs.
+                    monDocument.Load(nur)
+
+                    For Each leNode In monDocument.SelectSingleNode("//Comparateur.My.MySettings").ChildNodes
+                        Dim ValueByKey As SettingsPropertyValue = My.Settings.PropertyValues(leNode.Attributes("name").Value)
+
+                        Try
+                            ' Non-string settings go through Val, so unparsable text becomes 0; a
+                            ' failure here skips only that entry.
+                            If ValueByKey.PropertyValue.GetType().ToString() = "System.String" Then
+                                ValueByKey.PropertyValue = leNode.FirstChild.FirstChild.Value.ToString()
+                            Else
+                                ValueByKey.PropertyValue = Val(leNode.FirstChild.FirstChild.Value.ToString())
+                            End If
+                        Catch ex As Exception
+
+                        End Try
+
+                    Next
+                    My.Settings.Save()
+                End If
+
+            Catch ex As Exception
+                ' A missing folder or an unreadable file also ends up here.
+                load_parameters()
+                save_parameters()
+                My.Settings.Save()
+            End Try
+            ' Set even after a failure, so each version tries only once.
+            My.Settings.settingsrestored = version
+            My.Settings.Save()
+        End If
+    End Sub
+End Module
