@@ -13,6 +13,18 @@ Public MustInherit Class WorkFolder
         Environment.CurrentDirectory = Dir
     End Sub
 
+    ''' <summary>
+    ''' Lays out a Windows folder name both ways Mono reads it: real nested folders (what XmlDocument
+    ''' and other Uri-based readers open) and a link under the one-piece name (what Directory.GetFiles
+    ''' lists). Returns the real folder.
+    ''' </summary>
+    Protected Shared Function WindowsFolder(name As String) As String
+        Dim real = name.Replace("\", "/")
+        Directory.CreateDirectory(real)
+        Process.Start("ln", "-sfn """ & Path.GetFullPath(real) & """ """ & name & """").WaitForExit()
+        Return real
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Environment.CurrentDirectory = oldDir
     End Sub

@@ -13,7 +13,7 @@ Module Data
 
     ''' <summary>
     ''' Overwrites every field and table slot it touches with the stored values, so unsaved edits
-    ''' are lost. Marques is appended to, not cleared, so a second call adds each brand again.
+    ''' are lost. Marques is cleared first, so a second call does not add each brand again.
     ''' </summary>
     Public Sub load_parameters()
         technicien = My.Settings.technicien
@@ -31,6 +31,7 @@ Module Data
         last_sent = My.Settings.lastsent
         ' Brands are stored as one string joined with "|". An empty setting adds nothing. A brand
         ' whose name contains "|" comes back as two brands.
+        Marques.Clear()
         If My.Settings.marques <> "" Then
             Dim values As String() = Split(My.Settings.marques, "|")
             For Each value As String In values
@@ -372,4 +373,19 @@ Module Data
     ''' Created at declaration so load_parameters can add brands to it directly.
     ''' </summary>
     Public Marques As AutoCompleteStringCollection = New AutoCompleteStringCollection
+
+    ''' <summary>
+    ''' A bench set point: the pressure and the consigne sent for it.
+    ''' </summary>
+    Public Structure pscons
+        Dim pression As Double
+        Dim consigne As Double
+    End Structure
+
+    ''' <summary>
+    ''' Upper bounds as load_parameters uses them: BP slots 1..9, MP slots 1..6, MOT slots 0..1.
+    ''' </summary>
+    Public BPliste(9) As pscons
+    Public MPliste(6) As pscons
+    Public MOTliste(1) As pscons
 End Module
