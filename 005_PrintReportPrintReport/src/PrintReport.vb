@@ -31,7 +31,7 @@ Public Class PrintReport
 
 
     ''' <summary>
-    ''' Builds the whole report on one A3 page, in millimetres, with y measured upward from the
+    ''' Builds the whole report on one A4 page, in millimetres, with y measured upward from the
     ''' bottom edge. Boxes are stacked downward from a running y named line. Each row is linedec (6
     ''' mm) tall and its text baseline sits 5 mm below the row top. With printPrix False the price
     ''' column, the prices and the total are left out.
@@ -41,7 +41,7 @@ Public Class PrintReport
         ' Any exception in the layout, such as a missing node or attribute, lands in the final
         ' Catch, so nothing at all is written for that report.
         Try
-            Dim Document As New PdfDocument(PaperType.A3, False, UnitOfMeasure.mm)
+            Dim Document As New PdfDocument(PaperType.A4, False, UnitOfMeasure.mm)
             Dim Page As New PdfFileWriter.PdfPage(Document)
             Dim Contents As New PdfContents(Page)
 
@@ -75,11 +75,11 @@ Public Class PrintReport
                 line -= 12
                 Dim T1 As String = Prop.Substring(0, 45)
                 Dim T2 As String = ""
-                ' The split uses the last space anywhere in the name, not only within the first 45
-                ' characters. InStrRev is 1-based, so T1 keeps the space and T2 starts just after
+                ' The split uses the last space within the first 45 characters, so the first line
+                ' fits the box. InStrRev is 1-based, so T1 keeps the space and T2 starts just after
                 ' it. For "Jean Dupont" the position is 5, giving "Jean " and "Dupont".
                 If T1.Contains(" ") Then
-                    Dim pos As Integer = InStrRev(Prop, " ")
+                    Dim pos As Integer = InStrRev(T1, " ")
                     T1 = Prop.Substring(0, pos)
                     T2 = Prop.Substring(pos)
                 Else
@@ -391,7 +391,7 @@ Public Class PrintReport
                 ' The flow box is placed 40 mm below the inhalation row, inside the same 60 mm
                 ' block.
                 Dim lastlinedelta As Integer = -40
-                Contents.DrawRectangle(10, lastline - 27 + lastlinedelta, 55, 14 + lastlinedelta, PaintOp.Fill)
+                Contents.DrawRectangle(10, lastline - 27 + lastlinedelta, 55, 14, PaintOp.Fill)
                 drawRect(Contents, 10, lastline - 20 + lastlinedelta, 65, lastline - 13 + lastlinedelta)
                 Contents.DrawText(ArialNormal, 11, 12, lastline - 18 + lastlinedelta, TextJustify.Left, DrawStyle.Normal, Color.Black, "Débit :")
                 Contents.DrawText(ArialNormal, 11, 62, lastline - 18 + lastlinedelta, TextJustify.Right, DrawStyle.Normal, Color.Black, debit & " lt/min")
