@@ -66,7 +66,7 @@ Module OLDSendMail
             to_ &= "," & My.Settings.MMAIL
         End If
         ' This calls SendMail.Send, not the Send in this module.
-        If SendMail.Send(My.Settings.MMAIL, to_, "Pensez à faire réviser vos détendeurs", msg, "", My.Settings.SMTP, num <> 0) Then
+        If SendMail.Send(My.Settings.MMAIL, to_, "Pensez à faire réviser vos détendeurs", msg, "", My.Settings.SMTP, False) Then
             Dim cmd As System.Data.OleDb.OleDbCommand = New System.Data.OleDb.OleDbCommand("update RAPPORTS set envoye=Yes where numero = " & num, con)
             cmd.ExecuteNonQuery()
         Else
