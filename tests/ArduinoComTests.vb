@@ -14,11 +14,7 @@ Public Class ArduinoComTests
         t.Start()
         t.Join()
         ' addBuff queued the row with BeginInvoke: let the form's thread run it.
-        For i = 1 To 50
-            Application.DoEvents()
-            If f.DataGridView1.Rows.Count >= 3 Then Exit For
-            Thread.Sleep(20)
-        Next
+        Pump(300)
         Assert.EndsWith(" second", CStr(f.DataGridView1.Rows(0).Cells(0).Value))
         Assert.EndsWith(" premier", CStr(f.DataGridView1.Rows(1).Cells(0).Value))
         f.Close()
