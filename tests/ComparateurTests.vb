@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports Comparateur
-
 ''' <summary>
 ''' 002_Comparateur: C2 to C7 through the program's own forms and modules.
 ''' </summary>

@@ -1,8 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Reflection
-Imports IxtaTra
-
 ''' <summary>
 ''' 003_IxtaTra: I1 to I3 on the sample reports, with the SMTP stand-in on this machine.
 ''' </summary>

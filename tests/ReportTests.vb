@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports Report = PrintReport.PrintReport.PrintReport
-
 ''' <summary>
 ''' 005_PrintReportPrintReport (P1) and 004_ReimprimerRapport (R1 to R5) on the sample reports.
 ''' </summary>

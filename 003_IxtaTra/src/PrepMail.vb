@@ -1,5 +1,3 @@
-Imports System.Xml
-
 ''' <summary>
 ''' Builds the reminder for one report from the report file that PrintReport reads.
 ''' </summary>
