@@ -102,6 +102,7 @@ Public Class PdfFont
         Doc = document
         Family = fontFamilyName
         Style = CType(fontStyle And (System.Drawing.FontStyle.Bold Or System.Drawing.FontStyle.Italic), XFontStyleEx)
+        ' A font that can't be had fails here, as PrintReport's setFonts expects.
         XFontOf(10)
     End Sub
 
@@ -109,17 +110,20 @@ Public Class PdfFont
         Return New XFont(Family, fontSize, Style)
     End Function
 
-    Private Function FromDesignUnits(fontSize As Double, value As Integer) As Double
-        Dim f = XFontOf(fontSize)
-        Return value * fontSize / f.Metrics.UnitsPerEm / Doc.Scale
+    ''' <summary>
+    ''' One of the font's metrics, from design units to the document's unit.
+    ''' </summary>
+    Private Function Metric(fontSize As Double, pick As Func(Of XFontMetrics, Integer)) As Double
+        Dim m = XFontOf(fontSize).Metrics
+        Return pick(m) * fontSize / m.UnitsPerEm / Doc.Scale
     End Function
 
     Public Function Ascent(fontSize As Double) As Double
-        Return FromDesignUnits(fontSize, XFontOf(fontSize).Metrics.Ascent)
+        Return Metric(fontSize, Function(m) m.Ascent)
     End Function
 
     Public Function Descent(fontSize As Double) As Double
-        Return FromDesignUnits(fontSize, XFontOf(fontSize).Metrics.Descent)
+        Return Metric(fontSize, Function(m) m.Descent)
     End Function
 
     Public Function LineSpacing(fontSize As Double) As Double
