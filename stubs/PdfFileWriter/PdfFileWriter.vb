@@ -137,17 +137,15 @@ End Class
 
 Public Class PdfImage
     Friend ReadOnly Image As XImage
-    Private Quality As Integer = -1
 
     Public Sub New(document As PdfDocument, imageFileName As String)
         Image = XImage.FromStream(New MemoryStream(File.ReadAllBytes(imageFileName)))
     End Sub
 
     ''' <summary>
-    ''' Kept for a re-encoding; PDFsharp embeds JPEG files as they are.
+    ''' Nothing to set: PDFsharp embeds JPEG files as they are, without re-encoding.
     ''' </summary>
     Public Sub SetImageQuality(imageQuality As Integer)
-        Quality = imageQuality
     End Sub
 
     ''' <summary>
