@@ -164,7 +164,8 @@ Public Class M_Arduino
     End Sub
 
     ''' <summary>
-    ''' Probes one port: opens it, sends WHO and waits for the receive handler to set ArduinoFound.
+    ''' Probes one port: clears ArduinoFound, opens the port, sends WHO and waits for the receive
+    ''' handler to set it again.
     ''' </summary>
     Function findOne(port As String) As Boolean
         Dim i As Integer = 0
@@ -175,6 +176,7 @@ Public Class M_Arduino
         Try
             Serial.PortName = port
             If doTrace Then log("try open " & port)
+            ArduinoFound = False
             Serial.Open()
             ' Gives the device a second after opening before the WHO query.
             Threading.Thread.Sleep(1000)
@@ -325,6 +327,7 @@ Public Class M_Arduino
 
 
                 Catch ex As Exception
+                    inputString = ""
                 End Try
                 Select Case Mid(inputString, 1, 3)
                     Case "CMO"
@@ -498,18 +501,18 @@ Public Class M_Arduino
                     Case "DEB"
                         Try
                             Dim s() As String = Split(inputString, "|")
-                            ' "." becomes "," and the string then goes through an implicit
-                            ' conversion that uses the current culture.
-                            temp = Replace(s(1), ".", ",")
-                            debit = Replace(s(2), ".", ",")
-                            debitLtMin = Replace(s(3), ".", ",")
-                            temperature = Replace(s(4), ".", ",")
+                            ' "." becomes the culture's decimal separator and the string then goes
+                            ' through an implicit conversion that uses the current culture.
+                            temp = Replace(s(1), ".", separateur1)
+                            debit = Replace(s(2), ".", separateur1)
+                            debitLtMin = Replace(s(3), ".", separateur1)
+                            temperature = Replace(s(4), ".", separateur1)
                             If s(9) = "1" Then
                                 moteurIsOnProperty = True
                             Else
                                 moteurIsOnProperty = False
                             End If
-                            RaiseEvent rawDebit(s(6).Replace(".", ","), s(7).Replace(".", ","))
+                            RaiseEvent rawDebit(s(6).Replace(".", separateur1), s(7).Replace(".", separateur1))
                             ' The time passed is millis from the last MES line; the DEB line
                             ' carries no timestamp of its own.
                             RaiseEvent debitReceived(debitLtMin, temperature, millis, moteurIsOnProperty)
