@@ -17,6 +17,7 @@ Public Class ComparateurTests
             "<?xml version=""1.0"" encoding=""utf-8""?><configuration><userSettings><Comparateur.My.MySettings>" &
             "<setting name=""technicien"" serializeAs=""String""><value>" & technicien & "</value></setting>" &
             "<setting name=""disconAfter"" serializeAs=""String""><value>" & disconAfter & "</value></setting>" &
+            "<setting name=""sendCopy"" serializeAs=""String""><value>True</value></setting>" &
             "</Comparateur.My.MySettings></userSettings></configuration>")
     End Sub
 
@@ -26,6 +27,7 @@ Public Class ComparateurTests
         restore_settings()
         Assert.Equal("Paul", settings.technicien)
         Assert.Equal(7, settings.disconAfter)
+        Assert.True(settings.sendCopy)
         Assert.NotEqual("", settings.settingsrestored)
 
         WriteUserConfig("Marc", "9")
@@ -72,6 +74,18 @@ Public Class ComparateurTests
         load_parameters()
         Assert.Equal(12.5, MOTliste(1).pression)
         Assert.Equal(250.0, MOTliste(1).consigne)
+
+        ' A comma-decimal culture: the fractional pressure comes back whole.
+        Dim culture = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+        Try
+            MOTliste(0).pression = 2.5
+            save_parameters()
+            load_parameters()
+            Assert.Equal(2.5, MOTliste(0).pression)
+        Finally
+            Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     Private Shared Sub Sample(f As Form1, debit As Double, temperature As Double, MP As Double, BP As Double, time As Long, moteurIsOn As Boolean)
@@ -84,7 +98,7 @@ Public Class ComparateurTests
     <Fact>
     Public Sub FlowMeasurementRunsBothStages()
         settings.db1 = 1
-        settings.db2 = 1
+        settings.db2 = 1.4                       ' stage 2 lasts 1 s, rounded
         Dim f As New Form1
         f.Show()
         f.Ardui.MP = 10

@@ -332,8 +332,9 @@ Module Data
         My.Settings.MP_11 = MPliste(5).consigne.ToString
         My.Settings.MP_12 = MPliste(6).consigne.ToString
 
-        My.Settings.TC_100 = MOTliste(0).pression.ToString
-        My.Settings.TC_250 = MOTliste(1).pression.ToString
+        ' Written with "." as the decimal point, since load_parameters reads them back with Val.
+        My.Settings.TC_100 = MOTliste(0).pression.ToString(Globalization.CultureInfo.InvariantCulture)
+        My.Settings.TC_250 = MOTliste(1).pression.ToString(Globalization.CultureInfo.InvariantCulture)
 
         ' Rebuilds the "|"-joined brand string that load_parameters splits. Brands A and B give
         ' "A|B", and an empty collection gives "", which load skips.

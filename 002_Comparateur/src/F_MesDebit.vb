@@ -166,7 +166,7 @@ Public Class F_MesDebit
 
 
         Dim tps As Integer = CInt((time - firstMillis) * 1.2)
-        If tps > 1000 * My.Settings.db2 Then
+        If tps > 1000 * CInt(My.Settings.db2) Then
             chPro(ProgressBar1, ProgressBar1.Maximum)
         Else
             chPro(ProgressBar1, tps)

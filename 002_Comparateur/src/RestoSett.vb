@@ -65,12 +65,13 @@ Module RestoSett
                         Dim ValueByKey As SettingsPropertyValue = My.Settings.PropertyValues(leNode.Attributes("name").Value)
 
                         Try
-                            ' Non-string settings go through Val, so unparsable text becomes 0; a
-                            ' failure here skips only that entry.
+                            ' Non-string settings are read back with their type's converter, as the
+                            ' file stores them; unparsable text fails, and a failure here skips only
+                            ' that entry.
                             If ValueByKey.PropertyValue.GetType().ToString() = "System.String" Then
                                 ValueByKey.PropertyValue = leNode.FirstChild.FirstChild.Value.ToString()
                             Else
-                                ValueByKey.PropertyValue = Val(leNode.FirstChild.FirstChild.Value.ToString())
+                                ValueByKey.PropertyValue = ComponentModel.TypeDescriptor.GetConverter(ValueByKey.PropertyValue.GetType()).ConvertFromInvariantString(leNode.FirstChild.FirstChild.Value.ToString())
                             End If
                         Catch ex As Exception
 
