@@ -80,16 +80,20 @@ Public Class ReportTests
 
     <Fact>
     Public Sub SearchesByOwnerAndSerials()
+        ' A report without a regulator: listed, and passed over by the serial searches.
+        File.WriteAllText("C:\Solvilix\rapports\rapport_11.xml", "<Rapport Numero=""11""><Proprietaire Nom=""Paul Blanc"" /></Rapport>")
+        File.Copy("C:\Solvilix\rapports\rapport_11.xml", "C:\Solvilix\rapports/rapport_11.xml")
         Dim f As New ReimprimerRapport.Form1
         f.Show()
-        For Each search In {"DUBOIS:10", "mo-773:9", "SP-900:2"}
+        Assert.Equal(4, f.DataGridView1.Rows.Count)
+        For Each search In {"DUBOIS:10", "mo-773:9", "SP-900:2", "blanc:11"}
             f.TextBox1.Text = search.Split(":"c)(0)
             f.Button1.PerformClick()
             Assert.Equal({search.Split(":"c)(1)}, Column(f, 2))
             Assert.Equal("", f.TextBox1.Text)
         Next
         f.Button1.PerformClick()
-        Assert.Equal(3, f.DataGridView1.Rows.Count)
+        Assert.Equal(4, f.DataGridView1.Rows.Count)
         f.Close()
     End Sub
 
@@ -103,6 +107,8 @@ Public Class ReportTests
         File.WriteAllText(config, File.ReadAllText(config).Replace("printPrix", "mesDebit"))
         Assert.True(f.getPrintPricesFromCompareteurSettings())
         File.Delete(config)
+        Assert.False(f.getPrintPricesFromCompareteurSettings())
+        File.Delete("profile\Local Settings\Application Data\Solvilix\")
         Assert.False(f.getPrintPricesFromCompareteurSettings())
     End Sub
 

@@ -29,7 +29,7 @@ Public Class Form1
     Function getPrintPricesFromCompareteurSettings() As Boolean
         Dim strAppDir As String = System.Environment.GetEnvironmentVariable("UserProfile") & _
 "\Local Settings\Application Data\Solvilix\"
-        Dir(strAppDir, FileAttribute.Directory)
+        If Dir(strAppDir, FileAttribute.Directory) = "" Then Return False
         Dim lastFile As String = ""
         Dim files As String()
         Dim mydate As Date
@@ -107,10 +107,10 @@ Public Class Form1
                     octopus = Nothing
                 End Try
                 ' A row is kept if the search text appears in the owner name, the regulator serial
-                ' or the octopus serial. The octopus is optional, so its test is skipped when it
-                ' is missing.
+                ' or the octopus serial. The regulator and the octopus are optional, so their tests
+                ' are skipped when they are missing.
                 If name = "" Or (InStr(xmlDoc.SelectSingleNode("/*/Proprietaire").Attributes("Nom").Value.ToLower, name.ToLower, vbTextCompare) <> 0 And name <> "") _
-                  Or (InStr(principal.Attributes("Numero").Value.ToLower, name.ToLower, vbTextCompare) <> 0 And name <> "") _
+                  Or (principal IsNot Nothing AndAlso InStr(principal.Attributes("Numero").Value.ToLower, name.ToLower, vbTextCompare) <> 0 And name <> "") _
                     Or (octopus IsNot Nothing AndAlso InStr(octopus.Attributes("Numero").Value.ToLower, name.ToLower, vbTextCompare) <> 0 And name <> "") Then
                     .Rows.Add()
                     node1 = xmlDoc.SelectSingleNode("/*/Proprietaire")
