@@ -50,8 +50,12 @@ Public Class ReportTests
 
     <Fact>
     Public Sub MissingReportWritesNothing()
+        ' One message for the missing file, then one when printing stops.
         Dim box = CloseNextMessageBox()
-        Call New Report(42).print(True)
+        Dim r As New Report(42)
+        Assert.True(box.Result)
+        box = CloseNextMessageBox()
+        r.print(True)
         Assert.True(box.Result)
         Assert.False(File.Exists("C:\Solvilix\Rapports\Rapport_42.pdf"))
     End Sub

@@ -17,7 +17,7 @@ Public Class PrintReport
     Dim num As Long
 
     ''' <summary>
-    ''' The XML load error is dropped here, so root is Nothing when the file is missing or invalid,
+    ''' The XML load error is shown here; root is then Nothing when the file is missing or invalid,
     ''' and print then stops in its outer handler without writing a PDF.
     ''' </summary>
     Public Sub New(ByVal numero As Long)
@@ -25,6 +25,7 @@ Public Class PrintReport
         Try
             doc.Load("C:\Solvilix\Rapports\Rapport_" & num & ".xml")
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
         root = doc.DocumentElement
     End Sub
@@ -351,6 +352,7 @@ Public Class PrintReport
         Dim PicSize As SizeD = Pic1.ImageSizeAndDensity(45, 45, 100)
         Contents.SaveGraphicsState()
         Contents.DrawImage(Pic1, 155, 252, PicSize.Width, PicSize.Height)
+        Contents.RestoreGraphicsState()
 
     End Sub
 
@@ -398,6 +400,7 @@ Public Class PrintReport
             End If
         Catch ex As Exception ' Pour vieux rapports
         End Try
+        Contents.RestoreGraphicsState()
 
 
         ' With the 5 mm gap at the start, each graph block uses 65 mm of height.
@@ -429,6 +432,7 @@ Public Class PrintReport
         Contents.DrawText(ArialNormal, 11, 12, lastline - 25, TextJustify.Left, DrawStyle.Normal, Color.Black, "Chute de pression :")
         Contents.DrawText(ArialNormal, 11, 62, lastline - 18, TextJustify.Right, DrawStyle.Normal, Color.Black, node.Attributes("Prep").Value & " b")
         Contents.DrawText(ArialNormal, 11, 62, lastline - 25, TextJustify.Right, DrawStyle.Normal, Color.Black, node.Attributes("ChP").Value & " b")
+        Contents.RestoreGraphicsState()
         lastline = lastline - 60
     End Sub
 
@@ -439,6 +443,7 @@ Public Class PrintReport
         Dim PicSize As SizeD = Pic1.ImageSizeAndDensity(100, 100, 100)
         Contents.SaveGraphicsState()
         Contents.DrawImage(Pic1, 5, 5, PicSize.Width, PicSize.Height)
+        Contents.RestoreGraphicsState()
 
     End Sub
 
