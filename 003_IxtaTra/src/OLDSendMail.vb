@@ -11,7 +11,7 @@ Module OLDSendMail
     Public Function Send(Ifrom As String, Ito As String, ISubject As String, IBody As String, Iattechement As String, smtp As String, numero As Integer) As Boolean
         Try
             Dim message As New MimeMessage 'MimeKit
-            Dim M_from As New MailboxAddress(My.Settings.TECH, PrepMail.email)
+            Dim M_from As New MailboxAddress(My.Settings.TECH, Ifrom)
             message.From.Add(M_from)
             ' Empty entries are skipped, so a trailing comma adds no recipient; each address also
             ' serves as its own display name.
@@ -42,14 +42,15 @@ Module OLDSendMail
                 builder.Attachments.Add(Iattechement)
                 message.Body = builder.ToMessageBody
             End If
-            Dim client As New Smtp.SmtpClient
-            Dim nc As New System.Net.NetworkCredential(My.Settings.SMTPUSER, My.Settings.SMTPPWD)
-            ' StartTls needs the server to offer STARTTLS; otherwise Connect throws and the send
-            ' fails.
-            client.Connect(smtp, My.Settings.SMTPPORT, SecureSocketOptions.StartTls)
-            client.Authenticate(nc)
-            client.Send(message)
-            client.Disconnect(True)
+            Using client As New Smtp.SmtpClient
+                Dim nc As New System.Net.NetworkCredential(My.Settings.SMTPUSER, My.Settings.SMTPPWD)
+                ' StartTls needs the server to offer STARTTLS; otherwise Connect throws and the send
+                ' fails.
+                client.Connect(smtp, My.Settings.SMTPPORT, SecureSocketOptions.StartTls)
+                client.Authenticate(nc)
+                client.Send(message)
+                client.Disconnect(True)
+            End Using
         Catch ex As Exception
             MsgBox("Envoi du mail pour le rapport " & numero & vbNewLine & ex.Message & vbNewLine)
             Return False

@@ -11,8 +11,11 @@ Public Class Preview
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         ' con must be closed on entry, since Open throws on an already open connection.
         con.Open()
-        OLDSendMail.send_rap(num, con)
-        con.Close()
+        Try
+            OLDSendMail.send_rap(num, con)
+        Finally
+            con.Close()
+        End Try
         Me.Close()
     End Sub
 

@@ -43,14 +43,15 @@ Module SendMail
                 builder.Attachments.Add(Iattechement)
                 message.Body = builder.ToMessageBody
             End If
-            Dim client As New Smtp.SmtpClient
-            Dim nc As New System.Net.NetworkCredential(My.Settings.SMTPUSER, My.Settings.SMTPPWD)
-            ' With Auto, MailKit uses implicit SSL on port 465, STARTTLS when the server offers
-            ' it, and no encryption otherwise.
-            client.Connect(smtp, My.Settings.SMTPPORT, SecureSocketOptions.Auto)
-            client.Authenticate(nc)
-            client.Send(message)
-            client.Disconnect(True)
+            Using client As New Smtp.SmtpClient
+                Dim nc As New System.Net.NetworkCredential(My.Settings.SMTPUSER, My.Settings.SMTPPWD)
+                ' With Auto, MailKit uses implicit SSL on port 465, STARTTLS when the server offers
+                ' it, and no encryption otherwise.
+                client.Connect(smtp, My.Settings.SMTPPORT, SecureSocketOptions.Auto)
+                client.Authenticate(nc)
+                client.Send(message)
+                client.Disconnect(True)
+            End Using
         Catch ex As Exception
             If noerr = False Then
                 MsgBox("Envoi du mail " & ex.Message & vbNewLine)
