@@ -1,6 +1,6 @@
 ''' <summary>
-''' 001_ArduinoCom: A5 (debug window, trace log) and A1's error path. A1 to A4 need the bench on a
-''' serial port, which Mono cannot drive here (no DataReceived, no pty).
+''' 001_ArduinoCom: the debug window, the trace log and find without a bench. The bench's replies
+''' need it on a serial port, which Mono cannot drive here (no DataReceived, no pty).
 ''' </summary>
 Public Class ArduinoComTests
     Inherits WorkFolder

@@ -1,5 +1,5 @@
 ''' <summary>
-''' 002_Comparateur: C2 to C7 through the program's own forms and modules.
+''' 002_Comparateur through the program's own forms and modules.
 ''' </summary>
 Public Class ComparateurTests
     Inherits WorkFolder

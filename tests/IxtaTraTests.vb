@@ -1,5 +1,5 @@
 ''' <summary>
-''' 003_IxtaTra: I1 to I3 on the sample reports, with the SMTP stand-in on this machine.
+''' 003_IxtaTra: prepare, preview and send on the sample reports, with the SMTP stand-in on this machine.
 ''' </summary>
 Public Class IxtaTraTests
     Inherits ReportFolder

@@ -1,5 +1,5 @@
 ''' <summary>
-''' 005_PrintReportPrintReport (P1) and 004_ReimprimerRapport (R1 to R5) on the sample reports.
+''' 005_PrintReportPrintReport and 004_ReimprimerRapport on the sample reports.
 ''' </summary>
 Public Class ReportTests
     Inherits ReportFolder
