@@ -298,7 +298,6 @@ Public Class M_Arduino
                     inputString = Serial.ReadLine()
                     If doDebug Then dbgFrm.addBuff(inputString)
                     If doTrace Then log(">" & inputString)
-                    Dim nbbytes1 As Long = Serial.BytesToRead
                     ' Only lines starting "DURILI-" or "#WHO!DURILI-VER4.0" are handled. Any other
                     ' line exits the whole handler, and lines still buffered wait for the next
                     ' DataReceived.
