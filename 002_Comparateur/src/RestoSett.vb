@@ -5,30 +5,26 @@ Module RestoSett
    Public Sub restore_settings()
 
 
-        Dim Message As String
-        Dim file As String
-        Dim nur As String
+        Dim settingsFolder As String
+        Dim newestConfig As String
         Dim Names() As String
         Dim separationDate As DateTime
-        Dim lastpsd As DateTime
+        Dim lastWrite As DateTime
         Dim version As String
-        Dim bool As Boolean
 
 
         version = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor
         ' Version is Major.Minor only, so builds that differ in build or revision number do not
         ' restore again.
-        bool = My.Settings.settingsrestored = version
-        If bool = False Then
-            Message = Environment.GetEnvironmentVariable("UserProfile") & "\AppData\Local\Solvilix"
-            file = Dir(Message, vbDirectory)
-            nur = ""
+        If My.Settings.settingsrestored <> version Then
+            settingsFolder = Environment.GetEnvironmentVariable("UserProfile") & "\AppData\Local\Solvilix"
+            newestConfig = ""
 
 
 
             Try
 
-                Names = IO.Directory.GetFiles(Message, "*.*", System.IO.SearchOption.AllDirectories)
+                Names = IO.Directory.GetFiles(settingsFolder, "*.*", System.IO.SearchOption.AllDirectories)
                 If Names.Length = 0 Then
                 Else
                     separationDate = New DateTime(2000, 1, 1)
@@ -39,13 +35,13 @@ Module RestoSett
                         If InStr(Name, "Comparateur.exe") <> 0 Then
 
                             If Right(Name, 11) = "user.config" Then
-                                lastpsd = System.IO.File.GetLastWriteTime(Name)
+                                lastWrite = System.IO.File.GetLastWriteTime(Name)
 
                                 ' Keeps the newest user.config; files last written before 2000 are
                                 ' ignored.
-                                If lastpsd > separationDate Then
-                                    separationDate = lastpsd
-                                    nur = Name
+                                If lastWrite > separationDate Then
+                                    separationDate = lastWrite
+                                    newestConfig = Name
                                 End If
 
                             End If
@@ -58,8 +54,9 @@ Module RestoSett
                     Dim monDocument As XmlDocument
                     Dim leNode As XmlNode
                     monDocument = New XmlDocument()
-                    ' With no match, nur is still empty, so Load throws and the outer Catch runs.
-                    monDocument.Load(nur)
+                    ' With no match, newestConfig is still empty, so Load throws and the outer Catch
+                    ' runs.
+                    monDocument.Load(newestConfig)
 
                     For Each leNode In monDocument.SelectSingleNode("//Comparateur.My.MySettings").ChildNodes
                         Dim ValueByKey As SettingsPropertyValue = My.Settings.PropertyValues(leNode.Attributes("name").Value)
