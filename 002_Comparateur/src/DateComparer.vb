@@ -34,9 +34,7 @@ Public Class DateComparer
         Dim result As String = Strings.Left(name, pos2 - 1)
 
         result = Microsoft.VisualBasic.Right(result, result.Length - pos)
-        Dim num As Integer
-        num = CInt(result)
-        getNumFromName = num
+        Return CInt(result)
     End Function
 
 End Class
