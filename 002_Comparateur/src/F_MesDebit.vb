@@ -73,20 +73,20 @@ Public Class F_MesDebit
     ''' <summary>
     ''' Samples can arrive off the UI thread, so control updates go through Invoke when required.
     ''' </summary>
-    Private Sub chPro(ByVal TB As ProgressBar, ByVal txt As Integer)
+    Private Sub chPro(ByVal TB As ProgressBar, ByVal value As Integer)
         If TB.InvokeRequired Then
             Dim d As New changeProgress(AddressOf chPro)
-            TB.Invoke(d, New Object() {TB, txt})
+            TB.Invoke(d, New Object() {TB, value})
         Else
-            TB.Value = txt
+            TB.Value = value
         End If
     End Sub
-    Private Sub chProMax(ByVal TB As ProgressBar, ByVal txt As Integer)
+    Private Sub chProMax(ByVal TB As ProgressBar, ByVal value As Integer)
         If TB.InvokeRequired Then
             Dim d As New changeProgress(AddressOf chProMax)
-            TB.Invoke(d, New Object() {TB, txt})
+            TB.Invoke(d, New Object() {TB, value})
         Else
-            TB.Maximum = txt
+            TB.Maximum = value
         End If
     End Sub
 
@@ -209,9 +209,9 @@ Public Class F_MesDebit
                 motWasOn = False
                 mesure2Start()
             End If
-            firstMillis = CInt(time)
+            firstMillis = time
             totalTpsDebit = 0
-            lastMillis = CInt(time)
+            lastMillis = time
             chPro(ProgressBar1, 0)
         Else
             If mesureNum = 1 Then
@@ -223,10 +223,10 @@ Public Class F_MesDebit
                 If Not motWasOn And moteurIsOn Then
                     motWasOn = True
 
-                    firstMillis = CInt(time)
+                    firstMillis = time
 
                     totalTpsDebit = 0
-                    lastMillis = CInt(time)
+                    lastMillis = time
                 End If
 
                 mesure2Do(debit, temperature, MP, BP, time)
@@ -241,7 +241,7 @@ Public Class F_MesDebit
             chTxt(Label6, totalTpsDebit)
 
 
-            lastMillis = CInt(time)
+            lastMillis = time
 
             ' Stage 1 lasts db1 seconds, and stage 2 lasts db2 seconds rounded to a whole number.
             If (time - firstMillis >= 1000 * My.Settings.db1 And mesureNum = 1) Or (time - firstMillis >= 1000 * CInt(My.Settings.db2) And mesureNum = 2) Then
