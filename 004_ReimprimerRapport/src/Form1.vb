@@ -18,9 +18,9 @@ Public Class Form1
         ' Check le prixPrint par défaut sur la valeur de comparateur
         CheckBox1.Checked = getPrintPricesFromCompareteurSettings()
 
-        ' This must run after fill so the rows exist. Column 2 is "num", so
-        ' DataGridView1_SortCompare orders it by number and the newest report comes first.
-        DataGridView1.Sort(DataGridView1.Columns(2), System.ComponentModel.ListSortDirection.Descending)
+        ' This must run after fill so the rows exist. DataGridView1_SortCompare orders the num
+        ' column by number, so the newest report comes first.
+        DataGridView1.Sort(num, System.ComponentModel.ListSortDirection.Descending)
     End Sub
     ''' <summary>
     ''' Returns False when no matching user.config is found. When a file is found, the default is
@@ -33,7 +33,7 @@ Public Class Form1
         Dim lastFile As String = ""
         Dim files As String()
         Dim mydate As Date
-        Dim TC As Date
+        Dim lastWrite As Date
         files = Directory.GetFiles(strAppDir, "*.*", SearchOption.AllDirectories)
 
         ' Find latest config file of comparateur looking on "Comparateur.exe" in its path
@@ -46,9 +46,9 @@ Public Class Form1
                     ' Check if extension is "user.config"
                     If Strings.Right(Str, 11) = "user.config" Then
 
-                        TC = File.GetLastWriteTime(Str)
-                        If (TC > mydate) Then
-                            mydate = TC
+                        lastWrite = File.GetLastWriteTime(Str)
+                        If (lastWrite > mydate) Then
+                            mydate = lastWrite
                             lastFile = Str
                         End If
                     End If
@@ -142,15 +142,15 @@ Public Class Form1
                         .Rows(.RowCount - 1).Cells(4).Value = ""
                     End If
 
-                    Dim lenP As Integer
-                    Dim i As Integer
-                    Dim lastone As String
-                    lenP = InStrRev(strXml, "_")
-                    i = InStrRev(strXml, ".")
+                    Dim underscorePos As Integer
+                    Dim dotPos As Integer
+                    Dim number As String
+                    underscorePos = InStrRev(strXml, "_")
+                    dotPos = InStrRev(strXml, ".")
                     ' This takes the text between the last "_" and the last ".". For example,
                     ' "...\rapport_123.xml" gives "123".
-                    lastone = Mid(strXml, lenP + 1, i - lenP - 1)
-                    .Rows(.RowCount - 1).Cells(2).Value = lastone
+                    number = Mid(strXml, underscorePos + 1, dotPos - underscorePos - 1)
+                    .Rows(.RowCount - 1).Cells(2).Value = number
                 End If
             End With
         Next
