@@ -1,5 +1,6 @@
 ''' <summary>
-''' 003_IxtaTra: prepare, preview and send on the sample reports, with the SMTP stand-in on this machine.
+''' 003_IxtaTra: prepare, preview and send on the sample reports, with the SMTP stand-in on this
+''' machine.
 ''' </summary>
 Public Class IxtaTraTests
     Inherits ReportFolder
